@@ -25,9 +25,9 @@ Public Class GBarChart
     ''' Holds the same rectangles as bars, in drawing order.
     ''' </summary>
     Private lbars As New List(Of Rectangle)
-    Private _NotificationLines As New NotificationLineCollection
+    Private WithEvents _NotificationLines As New NotificationLineCollection
     Private _DrawGraphLines As Boolean = True
-    Private _data As New GBarChartDataCollection
+    Private WithEvents _data As New GBarChartDataCollection
     Private _BarDistance As Integer = 20
     Private _AdjustTotalValue As Boolean = False
     Private _NotAdjustedMaximum As Integer = 40
@@ -259,6 +259,27 @@ Public Property DrawNotificationLines As Boolean
             End If
         End Set
     End Property
+    ' The chart listens to every item while it is in the collection and repaints on each change.
+    Private Sub Data_ItemAdded(ByVal sender As Object, ByVal e As GBarChartDataCollectionEventArgs) Handles _data.ItemAdded
+        AddHandler e.Item.PropertyChanged, AddressOf Item_PropertyChanged
+        Invalidate()
+    End Sub
+    Private Sub Data_ItemRemoving(ByVal sender As Object, ByVal e As GBarChartDataCollectionEventArgs) Handles _data.ItemRemoving
+        RemoveHandler e.Item.PropertyChanged, AddressOf Item_PropertyChanged
+        Invalidate()
+    End Sub
+    Private Sub NotificationLines_ItemAdded(ByVal sender As Object, ByVal e As NotificationLineCollectionEventArgs) Handles _NotificationLines.ItemAdded
+        AddHandler e.Item.PropertyChanged, AddressOf Item_PropertyChanged
+        Invalidate()
+    End Sub
+    Private Sub NotificationLines_ItemRemoving(ByVal sender As Object, ByVal e As NotificationLineCollectionEventArgs) Handles _NotificationLines.ItemRemoving
+        RemoveHandler e.Item.PropertyChanged, AddressOf Item_PropertyChanged
+        Invalidate()
+    End Sub
+    Private Sub Item_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs)
+        Invalidate()
+    End Sub
+
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim g = e.Graphics
         g.SmoothingMode = SmoothingMode.HighQuality

@@ -10,7 +10,7 @@ Public Class GBlockChart
 
 #Region "Properties"
 
-    Private _data As GBlockChartDataCollection = New GBlockChartDataCollection
+    Private WithEvents _data As GBlockChartDataCollection = New GBlockChartDataCollection
     <Category("Data"), Description("Alle Daten, die momentan diesem BlockChart zugeordnet sind. "), [ReadOnly](True), Browsable(True)>
     Public ReadOnly Property Data As GBlockChartDataCollection
         Get
@@ -368,6 +368,19 @@ Public Class GBlockChart
 #End Region
 
 #Region "Control Logic"
+
+    ' The chart listens to every item while it is in the collection and repaints on each change.
+    Private Sub Data_ItemAdded(ByVal sender As Object, ByVal e As GBlockChartDataCollectionEventArgs) Handles _data.ItemAdded
+        AddHandler e.Item.PropertyChanged, AddressOf Item_PropertyChanged
+        Invalidate()
+    End Sub
+    Private Sub Data_ItemRemoving(ByVal sender As Object, ByVal e As GBlockChartDataCollectionEventArgs) Handles _data.ItemRemoving
+        RemoveHandler e.Item.PropertyChanged, AddressOf Item_PropertyChanged
+        Invalidate()
+    End Sub
+    Private Sub Item_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs)
+        Invalidate()
+    End Sub
 
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         ' The base OnPaint is not called, so handlers of this control's Paint event are not

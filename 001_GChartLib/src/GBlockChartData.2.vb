@@ -14,7 +14,7 @@ Public Class GBlockChartDataCollection
 	''' complete collection while it is being cleared.
 	''' </summary>
 	Protected Overrides Sub ClearItems()
-		For Each item In Me
+		For Each item As GBlockChartData In Me
 			RaiseEvent ItemRemoving(Me, New GBlockChartDataCollectionEventArgs(item))
 		Next
 		MyBase.ClearItems()

@@ -16,7 +16,7 @@ Partial Public Class GCircleChart
 	''' Data exposes this one instance read-only, so callers change its contents instead of
 	''' replacing it.
 	''' </summary>
-	Private _data As New GCircleChartDataCollection
+	Private WithEvents _data As New GCircleChartDataCollection
 	Private _Minimum As Integer = 0
 	Private _Maximum As Integer = 100
 	Private _CircleColor As Color = SystemColors.ButtonHighlight
@@ -194,6 +194,19 @@ Partial Public Class GCircleChart
 		' are derived from Width and Height.
 		SetStyle(ControlStyles.UserPaint Or ControlStyles.ResizeRedraw Or ControlStyles.SupportsTransparentBackColor Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer, True)
 		UpdateStyles()
+	End Sub
+
+	' The chart listens to every item while it is in the collection and repaints on each change.
+	Private Sub Data_ItemAdded(ByVal sender As Object, ByVal e As GCircleChartDataCollectionEventArgs) Handles _data.ItemAdded
+		AddHandler e.Item.PropertyChanged, AddressOf Item_PropertyChanged
+		Invalidate()
+	End Sub
+	Private Sub Data_ItemRemoving(ByVal sender As Object, ByVal e As GCircleChartDataCollectionEventArgs) Handles _data.ItemRemoving
+		RemoveHandler e.Item.PropertyChanged, AddressOf Item_PropertyChanged
+		Invalidate()
+	End Sub
+	Private Sub Item_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs)
+		Invalidate()
 	End Sub
 
 	''' <summary>

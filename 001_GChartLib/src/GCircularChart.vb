@@ -12,7 +12,7 @@ Imports System.Windows.Forms.Design
 Public Class GCircularChart
     Inherits Control
 
-    Private _data As GCircularChartDataCollection = New GCircularChartDataCollection
+    Private WithEvents _data As GCircularChartDataCollection = New GCircularChartDataCollection
     Private _InnerCircleSize As Integer = 80
     Private _ChartGap As Integer = 40
     Private _InnerCircleColor As Color = Color.Transparent
@@ -100,6 +100,19 @@ Public Class GCircularChart
             End If
         End Set
     End Property
+
+    ' The chart listens to every item while it is in the collection and repaints on each change.
+    Private Sub Data_ItemAdded(ByVal sender As Object, ByVal e As GCircularChartDataCollectionEventArgs) Handles _data.ItemAdded
+        AddHandler e.Item.PropertyChanged, AddressOf Item_PropertyChanged
+        Invalidate()
+    End Sub
+    Private Sub Data_ItemRemoving(ByVal sender As Object, ByVal e As GCircularChartDataCollectionEventArgs) Handles _data.ItemRemoving
+        RemoveHandler e.Item.PropertyChanged, AddressOf Item_PropertyChanged
+        Invalidate()
+    End Sub
+    Private Sub Item_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs)
+        Invalidate()
+    End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         Dim g = e.Graphics

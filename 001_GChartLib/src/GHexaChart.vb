@@ -73,7 +73,7 @@ Public Class GHexaChart
     Private _ToolTipIsActive As Boolean = False
     Private _ShowPointDescriptions As Boolean = True
     '----------------------------
-    Private _data As New GHexaChartDataCollection
+    Private WithEvents _data As New GHexaChartDataCollection
     ''' <summary>
     ''' Index of the legend entry under the mouse, or -1 for none. The same index is used for
     ''' _DataRects and Data.
@@ -443,6 +443,88 @@ Public Class GHexaChart
             Dim p1Arr As Point() = pList.ToArray
             g.DrawPolygon(New Pen(_InnerStructureColor, _HexagonLineWidth - 2), p1Arr)
             g.DrawPolygon(New Pen(_InnerStructureColor, _HexagonLineWidth - 2), p2Arr)
+        End If
+    End Sub
+
+
+    ' Repaints when a data set is added or removed. GHexaChartData itself raises no events.
+    Private Sub Data_ItemAdded(ByVal sender As Object, ByVal e As GHexaChartDataCollectionEventArgs) Handles _data.ItemAdded
+        Invalidate()
+    End Sub
+    Private Sub Data_ItemRemoving(ByVal sender As Object, ByVal e As GHexaChartDataCollectionEventArgs) Handles _data.ItemRemoving
+        Invalidate()
+    End Sub
+
+    '-----------------------Drawing---------------------------------
+
+    ''' <summary>
+    ''' Draws the hexagon with corner 0 at the top left and the others clockwise, its inner
+    ''' structure, every data set whose Values is set, and the legend below the hexagon.
+    ''' </summary>
+    Protected Overrides Sub OnPaint(e As PaintEventArgs)
+        Dim g As Graphics = e.Graphics
+        g.SmoothingMode = SmoothingMode.HighQuality
+
+        ' The hexagon lies flat: 2 * HexagonSideLength wide, its bounding box HexagonGap from the
+        ' top left. With the defaults it spans X 10 to 110 and Y 10 to 96.
+        Dim halfHeight As Integer = CInt(_HexagonSideLength * Math.Sqrt(3) / 2)
+        Dim mid As New Point(_HexagonGap + _HexagonSideLength, _HexagonGap + halfHeight)
+        Dim points(5) As Point
+        For i As Integer = 0 To 5
+            Dim angle As Double = (i * 60 - 120) * Math.PI / 180
+            points(i) = New Point(mid.X + CInt(_HexagonSideLength * Math.Cos(angle)), mid.Y + CInt(_HexagonSideLength * Math.Sin(angle)))
+        Next
+
+        ' Shadows are offset 2 px right and down and drawn before what casts them.
+        If _DrawHexagonShadow Then
+            g.DrawPolygon(New Pen(_ShadowColor, _HexagonShadowWidth), points.Select(Function(p) New Point(p.X + 2, p.Y + 2)).ToArray)
+        End If
+        DrawInnerStructure(g, mid, points)
+        g.DrawPolygon(New Pen(_HexagonColor, _HexagonLineWidth), points)
+
+        For Each dat As GHexaChartData In _data
+            If dat.Values Is Nothing Then Continue For
+            ' Values(i) is the percentage of the way from the middle to corner i.
+            Dim dataPoints(5) As Point
+            For i As Integer = 0 To 5
+                dataPoints(i) = GetPointOnLine(mid, points(i), dat.Values(i))
+            Next
+            If _DrawDataShadow Then
+                g.DrawPolygon(New Pen(_ShadowColor, _DataLineWidth), dataPoints.Select(Function(p) New Point(p.X + 2, p.Y + 2)).ToArray)
+            End If
+            If _DrawFilledData Then
+                Dim fill As Brush = New SolidBrush(dat.FillColor)
+                If dat.UseGradient Then
+                    fill = New LinearGradientBrush(New Rectangle(_HexagonGap, _HexagonGap, 2 * _HexagonSideLength, 2 * halfHeight), dat.FillColor, dat.GradientColor, LinearGradientMode.Vertical)
+                ElseIf dat.UseFillStyle Then
+                    fill = New HatchBrush(dat.FillStyle, dat.FillColor, Color.Transparent)
+                End If
+                g.FillPolygon(fill, dataPoints)
+            End If
+            If _DrawDataBorders Then
+                g.DrawPolygon(New Pen(dat.BorderColor, _DataLineWidth), dataPoints)
+            End If
+            If _DrawDataPoints Then
+                For Each p As Point In dataPoints
+                    g.FillEllipse(New SolidBrush(dat.PointColor), New Rectangle(p.X - 2, p.Y - 2, 4, 4))
+                Next
+            End If
+        Next
+
+        ' One legend line per data set, in Data order, so that OnMouseMove finds Data(i) under
+        ' _DataRects(i).
+        _DataRects.Clear()
+        If _DrawDataNames Then
+            Dim entryTop As Integer = mid.Y + halfHeight + _HexagonGap
+            For Each dat As GHexaChartData In _data
+                Dim entry As New Rectangle(_HexagonGap, entryTop, 12 + g.MeasureString(dat.Name, Font).ToSize.Width, Font.Height)
+                Dim box As New Rectangle(entry.X, entry.Y + CInt((entry.Height - 8) / 2), 8, 8)
+                g.FillRectangle(New SolidBrush(dat.FillColor), box)
+                g.DrawRectangle(New Pen(dat.BorderColor), box)
+                g.DrawString(dat.Name, Font, New SolidBrush(ForeColor), entry.X + 12, entry.Y)
+                _DataRects.Add(entry)
+                entryTop += entry.Height
+            Next
         End If
     End Sub
 

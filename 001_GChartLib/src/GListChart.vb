@@ -1,6 +1,5 @@
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
-Imports System.Windows.Forms
 Imports System.Windows.Forms.Design
 <ToolboxBitmap(GetType(GListChart), "GListChart.bmp")>
 <System.ComponentModel.Designer(GetType(GListChartDesigner))>
