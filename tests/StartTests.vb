@@ -6,13 +6,14 @@ Public Class StartTests
     Public Sub TheProgramStartsWithForm1()
         Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WindowsApplication1.exe")
         Using program = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False, .RedirectStandardError = True})
-            ' Form1_Load gives the three text boxes their hints through the user32 stand-in.
+            ' Form1_Load gives the three text boxes their hints through the user32 stand-in. Mono
+            ' may write other lines first.
             Dim lines As New List(Of String)
             Dim reading = Task.Run(Sub()
                                        Do While lines.Count < 3
                                            Dim line = program.StandardError.ReadLine()
                                            If line Is Nothing Then Exit Do
-                                           lines.Add(line)
+                                           If line.StartsWith("SendMessageW") Then lines.Add(line)
                                        Loop
                                    End Sub)
             reading.Wait(TimeSpan.FromSeconds(60))
