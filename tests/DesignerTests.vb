@@ -29,4 +29,14 @@ Public Class DesignerTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub EachChartFindsItsToolboxBitmap()
+        For Each chart In {GetType(GBarChart), GetType(GBlockChart), GetType(GCircleChart), GetType(GCircularChart), GetType(GHexaChart), GetType(GListChart)}
+            Dim attribute = CType(TypeDescriptor.GetAttributes(chart)(GetType(ToolboxBitmapAttribute)), ToolboxBitmapAttribute)
+            Dim image = attribute.GetImage(chart)
+            Assert.True(image IsNot Nothing, chart.Name & " has no toolbox bitmap")
+            Assert.Equal(New Size(16, 16), image.Size)
+        Next
+    End Sub
+
 End Class
