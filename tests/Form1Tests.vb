@@ -43,7 +43,8 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub AddedValuesAreDrawnAsBars()
-        Add("10", "30")
+        ' A box without a number adds nothing.
+        Add("10", "", "ten", "30")
         Assert.Equal({10.0F, 30.0F}, graph.Values)
         Using bmp = Render(graph)
             ' From 10 at the bottom to 30 at the top: the first bar has no height, the second
@@ -56,12 +57,18 @@ Public Class Form1Tests
     <Fact>
     Public Sub SetFixesTheScale()
         Add("10", "30")
+        ' Nothing is set while a box holds no number.
+        Enter("tbMax", "2.5")
+        Enter("tbMin", "")
+        Click("btnSet")
+        Assert.False(graph.OverrideMax OrElse graph.OverrideMin)
+        Assert.Equal(100.0F, graph.OverrideMaxValue)
         Enter("tbMax", "100")
-        Enter("tbMin", "0")
+        Enter("tbMin", "0.5")
         Click("btnSet")
         Assert.True(graph.OverrideMax AndAlso graph.OverrideMin)
         Assert.Equal(100.0F, graph.OverrideMaxValue)
-        Assert.Equal(0.0F, graph.OverrideMinValue)
+        Assert.Equal(0.5F, graph.OverrideMinValue)
         Using bmp = Render(graph)
             Assert.True(FilledAt(bmp, 0.25, 0.95))
             Assert.False(FilledAt(bmp, 0.25, 0.85))

@@ -43,6 +43,12 @@ Public Class GBarChartTests
             AssertColor(Color.White, bmp, 23, 126)
             AssertColor(Color.Red, bmp, 23, 150)
         End Using
+        ' A total of zero leaves the bars without height.
+        chart.AdjustTotalValue = True
+        chart.Data(0).Values = {0, 0}
+        Using bmp = Render(chart)
+            AssertColor(Color.White, bmp, 23, 150)
+        End Using
     End Sub
 
     <Fact>

@@ -27,7 +27,12 @@ Public Class GBlockChartTests
     <Fact>
     Public Sub WithoutAdjustingTheBlockFollowsTheFixedRange()
         Dim chart As New GBlockChart With {.BackColor = Color.White}
-        chart.Data.Add(New GBlockChartData With {.Value = 50})
+        chart.Data.Add(New GBlockChartData With {.Value = 0})
+        Using bmp = Render(chart)
+            ' A total of zero leaves the block without height.
+            AssertColor(Color.White, bmp, 20, 150)
+        End Using
+        chart.Data(0).Value = 50
         Using bmp = Render(chart)
             ' Alone, the block takes all 155 px.
             AssertColor(Color.FromArgb(4, 66, 128), bmp, 20, 30)

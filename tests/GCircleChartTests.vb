@@ -50,6 +50,14 @@ Public Class GCircleChartTests
                 Assert.True(Inked(bmp, New Rectangle(10, big - 6, 12, 12), Color.White) > 5)
             End Using
         Next
+        ' A circle at the Minimum has no size and touches the outline: its line is one pixel.
+        chart.Data.Add(New GCircleChartData With {.Name = "Zero", .Value = 0, .LineColor = Color.Magenta})
+        For Each row In {249, 1}
+            chart.DataCirclesPosition = If(row = 1, GCircleChart.GraphDataCirclesPosition.Top, GCircleChart.GraphDataCirclesPosition.Bottom)
+            Using bmp = Render(chart)
+                AssertColor(Color.Magenta, bmp, 124, row)
+            End Using
+        Next
     End Sub
 
     <Fact>

@@ -114,7 +114,7 @@ Public Property DrawNotificationLines As Boolean
             End If
         End Set
     End Property
-    <Browsable(True), Category("Behavoir"), Description("Gibt das Maximum an, wenn der totale Wert nicht angepasst ist."), DefaultValue(100)> _
+    <Browsable(True), Category("Behavoir"), Description("Gibt das Maximum an, wenn der totale Wert nicht angepasst ist."), DefaultValue(40)> _
     Public Property NotAdjustedMaximum As Integer
         Get
             Return _NotAdjustedMaximum
@@ -295,7 +295,7 @@ Public Property DrawNotificationLines As Boolean
         lbars.Clear()
 
         ' Sum of every value in every group. With AdjustTotalValue each bar's height is its share
-        ' of this total, so the total must not be zero.
+        ' of this total; a total of zero leaves every bar at 0.
         If _AdjustTotalValue Then
             For a As Integer = 0 To Data.Count - 1
                 For b As Integer = 0 To Data(a).Values.Count - 1
@@ -320,13 +320,13 @@ Public Property DrawNotificationLines As Boolean
                         If _AdjustTotalValue Then
                             ' Example: value 10 of a total of 40 with Height 165 gives 41.25,
                             ' stored as 41.
-                            v = Item.Values(i) / verticletot * Height
+                            If verticletot <> 0 Then v = Item.Values(i) / verticletot * Height
                         Else
-                            ' Integer division, so NotAdjustedMaximum must differ from
-                            ' NotAdjustedMinimum. Example: Height 165, range 0 to 40, value 10
-                            ' gives 1650 \ 40 = 41. Values outside the range give bars taller than
-                            ' the control or with a negative height.
-                            v = Height * (Item.Values(i) - _NotAdjustedMinimum) \ (_NotAdjustedMaximum - _NotAdjustedMinimum)
+                            ' Integer division; a range of zero leaves every bar at 0. Example:
+                            ' Height 165, range 0 to 40, value 10 gives 1650 \ 40 = 41. Values
+                            ' outside the range give bars taller than the control or with a
+                            ' negative height.
+                            If _NotAdjustedMaximum <> _NotAdjustedMinimum Then v = Height * (Item.Values(i) - _NotAdjustedMinimum) \ (_NotAdjustedMaximum - _NotAdjustedMinimum)
                         End If
 
                         Dim newstartpoint As New Point(startpoint.X, Me.Height - 1 - v)
@@ -334,11 +334,12 @@ Public Property DrawNotificationLines As Boolean
                         If _DrawLinesBehindData Then
                             ' Both ends start with the same color, so the line is solid unless the
                             ' gradient option replaces them.
-                            Dim HLineBrush As New LinearGradientBrush(New Point(0, newstartpoint.Y), New Point(Width, newstartpoint.Y), _HorizontalLinesColor, _HorizontalLinesColor)
-                            If _DrawGradientHorizontalLines Then
-                                HLineBrush.LinearColors = {_HorizontalLinesColor, _HoritonzalGradientColor}
-                            End If
-                            g.FillRectangle(HLineBrush, New Rectangle(New Point(0, newstartpoint.Y), New Size(Width, 1)))
+                            Using HLineBrush As New LinearGradientBrush(New Point(0, newstartpoint.Y), New Point(Width, newstartpoint.Y), _HorizontalLinesColor, _HorizontalLinesColor)
+                                If _DrawGradientHorizontalLines Then
+                                    HLineBrush.LinearColors = {_HorizontalLinesColor, _HoritonzalGradientColor}
+                                End If
+                                g.FillRectangle(HLineBrush, New Rectangle(New Point(0, newstartpoint.Y), New Size(Width, 1)))
+                            End Using
                         End If
 
                     Next
@@ -359,9 +360,9 @@ Public Property DrawNotificationLines As Boolean
 
 
                 If _AdjustTotalValue Then
-                    v = Item.Values(i) / verticletot * Height
+                    If verticletot <> 0 Then v = Item.Values(i) / verticletot * Height
                 Else
-                    v = Height * (Item.Values(i) - _NotAdjustedMinimum) \ (_NotAdjustedMaximum - _NotAdjustedMinimum)
+                    If _NotAdjustedMaximum <> _NotAdjustedMinimum Then v = Height * (Item.Values(i) - _NotAdjustedMinimum) \ (_NotAdjustedMaximum - _NotAdjustedMinimum)
                 End If
 
                 ' Top of the bar. With height v its bottom lands on the baseline at Height - 1.
@@ -373,8 +374,10 @@ Public Property DrawNotificationLines As Boolean
                 Dim newSize As New Size(Item.BarSize, v)
 
                 ' FillColors is matched to Values by index, so it needs at least as many entries.
-                g.FillRectangle(New SolidBrush(Item.FillColors(i)), New Rectangle(newstartpoint, newSize))
-                g.DrawRectangle(New Pen(Item.FillColors(i)), New Rectangle(newstartpoint, newSize))
+                Using brush As New SolidBrush(Item.FillColors(i)), pen As New Pen(Item.FillColors(i))
+                    g.FillRectangle(brush, New Rectangle(newstartpoint, newSize))
+                    g.DrawRectangle(pen, New Rectangle(newstartpoint, newSize))
+                End Using
                 bars.Add(New Rectangle(newstartpoint, newSize), Item.Values(i))
                 lbars.Add(New Rectangle(newstartpoint, newSize))
                 ' Leaves a one-pixel gap between bars of the same group.
@@ -387,11 +390,12 @@ Public Property DrawNotificationLines As Boolean
         If Not _DrawLinesBehindData Then
             If _DrawHorizontalLines Then
                 For Each x In hlinestoadd
-                    Dim MyHorizontalLineBrush As New LinearGradientBrush(New Point(0, x), New Point(Width, x), _HorizontalLinesColor, _HorizontalLinesColor)
-                    If _DrawGradientHorizontalLines Then
-                        MyHorizontalLineBrush.LinearColors = {_HorizontalLinesColor, _HoritonzalGradientColor}
-                    End If
-                    g.FillRectangle(MyHorizontalLineBrush, New Rectangle(New Point(0, x), New Size(Width, 1)))
+                    Using MyHorizontalLineBrush As New LinearGradientBrush(New Point(0, x), New Point(Width, x), _HorizontalLinesColor, _HorizontalLinesColor)
+                        If _DrawGradientHorizontalLines Then
+                            MyHorizontalLineBrush.LinearColors = {_HorizontalLinesColor, _HoritonzalGradientColor}
+                        End If
+                        g.FillRectangle(MyHorizontalLineBrush, New Rectangle(New Point(0, x), New Size(Width, 1)))
+                    End Using
                 Next
             End If
         End If
@@ -401,7 +405,7 @@ Public Property DrawNotificationLines As Boolean
                 Dim lvalue As Integer = 0
                 ' Reference lines always use the fixed NotAdjustedMinimum/Maximum scale, even when
                 ' AdjustTotalValue scales the bars to the total.
-                lvalue = Height * (Item.Value - _NotAdjustedMinimum) \ (_NotAdjustedMaximum - _NotAdjustedMinimum)
+                If _NotAdjustedMaximum <> _NotAdjustedMinimum Then lvalue = Height * (Item.Value - _NotAdjustedMinimum) \ (_NotAdjustedMaximum - _NotAdjustedMinimum)
 
                 Dim l = New Point(1, Height - (lvalue + 1))
 
@@ -426,43 +430,49 @@ Public Property DrawNotificationLines As Boolean
                 Dim v As New Point(2, Height + 1 - (lvalue + CInt(g.MeasureString(CStr(Item.Value), _NotificationLineValueFont).Height)))
 
                 ' The gradient spans the line's length, from X 1 to just past shadowstart.
-                Dim GrBr As New LinearGradientBrush(New Point(l.X, l.Y), New Point(CInt(New Rectangle(New Point(l.X, l.Y), New Size(shadowstart, 1)).Width + 2), l.Y), Item.LineColor, Item.LineColor)
-                If Item.DrawGradient Then
-                    GrBr.LinearColors = {Item.LineColor, Item.GradientColor}
-                End If
-                g.FillRectangle(GrBr, New Rectangle(New Point(l.X, l.Y), New Size(shadowstart, 1)))
+                Using GrBr As New LinearGradientBrush(New Point(l.X, l.Y), New Point(CInt(New Rectangle(New Point(l.X, l.Y), New Size(shadowstart, 1)).Width + 2), l.Y), Item.LineColor, Item.LineColor), _
+                      BoxBrush As New SolidBrush(Item.LineColor), BoxPen As New Pen(Item.BoxColor), ShadowBrush As New SolidBrush(Item.NameShadowColor), _
+                      NameBrush As New SolidBrush(Item.NameForeColor), ValueBrush As New SolidBrush(Item.ValueForeColor)
+                    If Item.DrawGradient Then
+                        GrBr.LinearColors = {Item.LineColor, Item.GradientColor}
+                    End If
+                    g.FillRectangle(GrBr, New Rectangle(New Point(l.X, l.Y), New Size(shadowstart, 1)))
 
-                If Item.DrawColorBox Then
-                    g.FillRectangle(New SolidBrush(Item.LineColor), r)
-                    g.DrawRectangle(New Pen(Item.BoxColor), r)
-                End If
+                    If Item.DrawColorBox Then
+                        g.FillRectangle(BoxBrush, r)
+                        g.DrawRectangle(BoxPen, r)
+                    End If
 
-                If Item.DrawNameShadow Then
-                    ' The shadow is offset 1 px and drawn first so the name is painted over it.
-                    g.DrawString(Item.Name, Font, New SolidBrush(Item.NameShadowColor), New Point(lpo.X + 1, lpo.Y + 1))
-                End If
-                g.DrawString(Item.Name, Font, New SolidBrush(Item.NameForeColor), lpo)
+                    If Item.DrawNameShadow Then
+                        ' The shadow is offset 1 px and drawn first so the name is painted over it.
+                        g.DrawString(Item.Name, Font, ShadowBrush, New Point(lpo.X + 1, lpo.Y + 1))
+                    End If
+                    g.DrawString(Item.Name, Font, NameBrush, lpo)
 
-                If Item.DrawValue Then g.DrawString(Item.Value.ToString, _NotificationLineValueFont, New SolidBrush(Item.ValueForeColor), v)
+                    If Item.DrawValue Then g.DrawString(Item.Value.ToString, _NotificationLineValueFont, ValueBrush, v)
+                End Using
 
             Next
         End If
 
         ' Borders are drawn last so bars and lines never cover them.
         If _DrawGraphLines Then
-            Select Case _BorderStyle
-                Case GraphBorderStyle.LeftAndBottom
-                    g.DrawLine(New Pen(_GraphLineColor), New Point(1, 1), ll) '_Left
-                    g.DrawLine(New Pen(_GraphLineColor), ll, New Point(Me.Width, Me.Height - 1)) '_Deckel
-                Case GraphBorderStyle.Bottom
-                    g.DrawLine(New Pen(_GraphLineColor), ll, New Point(Me.Width, Me.Height - 1)) '_Deckel
-                Case GraphBorderStyle.Full
-                    ' Width - 1 and Height - 1 keep the right and bottom edges inside the client
-                    ' area.
-                    g.DrawRectangle(New Pen(_GraphLineColor), New Rectangle(New Point(0, 0), New Size(Width - 1, Height - 1)))
-                Case GraphBorderStyle.None
-            End Select
+            Using GraphLinePen As New Pen(_GraphLineColor)
+                Select Case _BorderStyle
+                    Case GraphBorderStyle.LeftAndBottom
+                        g.DrawLine(GraphLinePen, New Point(1, 1), ll) '_Left
+                        g.DrawLine(GraphLinePen, ll, New Point(Me.Width, Me.Height - 1)) '_Deckel
+                    Case GraphBorderStyle.Bottom
+                        g.DrawLine(GraphLinePen, ll, New Point(Me.Width, Me.Height - 1)) '_Deckel
+                    Case GraphBorderStyle.Full
+                        ' Width - 1 and Height - 1 keep the right and bottom edges inside the client
+                        ' area.
+                        g.DrawRectangle(GraphLinePen, New Rectangle(New Point(0, 0), New Size(Width - 1, Height - 1)))
+                    Case GraphBorderStyle.None
+                End Select
+            End Using
         End If
+        MyBase.OnPaint(e)
 
     End Sub
 #End Region

@@ -268,17 +268,16 @@ Public Class GBlockChart
     End Function
 
     Private Sub DrawBlockChart(g As Graphics)
-        ' This overwrites the BlockWidth field, so the property reports the control width after a
-        ' variable-width paint.
-        If Not _UseFixedBlockWidth Then _BlockWidth = Width
+        ' Without a fixed block width the blocks take the control width; BlockWidth stays as set.
+        Dim CurrentBlockWidth As Integer = If(_UseFixedBlockWidth, _BlockWidth, Width)
         Dim CurrentHeight As Integer = 1
         Dim AvailableHeight As Integer = Height
         Dim PerspectiveHeight As Integer = _BlockPerspectiveOffset
         Dim Distance As Integer = _BlockDistance
         ' HalfWidth is the x of the front edge and PerspectiveWidth the inset of the side edges. A
         ' width of 65 gives 32 (CInt rounds 32.5 to even) and 13.
-        Dim HalfWidth As Integer = CInt(_BlockWidth / 2)
-        Dim PerspectiveWidth As Integer = CInt(_BlockWidth / 5)
+        Dim HalfWidth As Integer = CInt(CurrentBlockWidth / 2)
+        Dim PerspectiveWidth As Integer = CInt(CurrentBlockWidth / 5)
 
         Dim NewTotalValue As Single
         ' One BlockDistance per item is reserved, leaving the rest for the block bodies.
@@ -296,12 +295,12 @@ Public Class GBlockChart
             Dim Block As Integer = 0
             If _AdjustTotalValue Then
                 ' Example: AvailableHeight 145 and values 10 and 30 give blocks of 36 and 109
-                ' (108.75 rounded).
-                Block = AvailableHeight * (dat.Value / NewTotalValue)
+                ' (108.75 rounded). A total of zero leaves every block at 0.
+                If NewTotalValue <> 0 Then Block = AvailableHeight * (dat.Value / NewTotalValue)
             Else
                 ' The multiply happens before the integer division, which keeps precision.
-                ' Example: 145 * 50 \ 100 = 72.
-                Block = AvailableHeight * (dat.Value - _NotAjustedValueMinimum) \ (_NotAjustedValueMaximum - _NotAjustedValueMinimum)
+                ' Example: 145 * 50 \ 100 = 72. A range of zero leaves every block at 0.
+                If _NotAjustedValueMaximum <> _NotAjustedValueMinimum Then Block = AvailableHeight * (dat.Value - _NotAjustedValueMinimum) \ (_NotAjustedValueMaximum - _NotAjustedValueMinimum)
             End If
             ' Y is counted up from the bottom, since screen y grows downward. This is the left
             ' face, running from the front edge back to the left edge.
@@ -312,26 +311,32 @@ Public Class GBlockChart
             ' Left face darkest, right face less dark, top in the plain colour, which gives the
             ' block its lighting.
             Dim fill As Color = SetShade(dat.FillColor, -50)
-            g.DrawPolygon(New Pen(fill), p)
-            g.FillPolygon(New SolidBrush(fill), p)
+            Using pen As New Pen(fill), brush As New SolidBrush(fill)
+                g.DrawPolygon(pen, p)
+                g.FillPolygon(brush, p)
+            End Using
             p = New Point() {New Point(HalfWidth, Me.Height - CurrentHeight),
-                            New Point(Me._BlockWidth - PerspectiveWidth, Me.Height - (CurrentHeight + CInt(PerspectiveHeight / 2))),
-                            New Point(Me._BlockWidth - PerspectiveWidth, Me.Height - (CurrentHeight + Block)),
+                            New Point(CurrentBlockWidth - PerspectiveWidth, Me.Height - (CurrentHeight + CInt(PerspectiveHeight / 2))),
+                            New Point(CurrentBlockWidth - PerspectiveWidth, Me.Height - (CurrentHeight + Block)),
                             New Point(HalfWidth, Me.Height - (CurrentHeight + Block) - CInt(PerspectiveHeight / 2))}
             fill = SetShade(dat.FillColor, -30)
-            g.DrawPolygon(New Pen(fill), p)
-            g.FillPolygon(New SolidBrush(fill), p)
+            Using pen As New Pen(fill), brush As New SolidBrush(fill)
+                g.DrawPolygon(pen, p)
+                g.FillPolygon(brush, p)
+            End Using
             ' Top face: a diamond over the block's top edge.
             p = New Point() {New Point(HalfWidth, Me.Height - (CurrentHeight + Block - CInt(PerspectiveHeight / 2))),
                             New Point(PerspectiveWidth, Me.Height - (CurrentHeight + Block)),
                             New Point(HalfWidth, Me.Height - (CurrentHeight + Block + CInt(PerspectiveHeight / 2))),
-                            New Point(Me._BlockWidth - PerspectiveWidth, Me.Height - (CurrentHeight + Block))}
+                            New Point(CurrentBlockWidth - PerspectiveWidth, Me.Height - (CurrentHeight + Block))}
             ' Label anchor: midpoint between the right face's upper outer corner and the front
             ' bottom corner. One point is added per item, in Data order.
-            DataNamesPoints.Add(GetPointOnLine(New Point(Me._BlockWidth - PerspectiveWidth, Me.Height - (CurrentHeight + Block)), New Point(HalfWidth, Me.Height - CurrentHeight), 50))
+            DataNamesPoints.Add(GetPointOnLine(New Point(CurrentBlockWidth - PerspectiveWidth, Me.Height - (CurrentHeight + Block)), New Point(HalfWidth, Me.Height - CurrentHeight), 50))
             fill = dat.FillColor
-            g.FillPolygon(New SolidBrush(fill), p)
-            g.DrawPolygon(New Pen(fill), p)
+            Using pen As New Pen(fill), brush As New SolidBrush(fill)
+                g.FillPolygon(brush, p)
+                g.DrawPolygon(pen, p)
+            End Using
             ' The next block starts Distance above this top, less half the perspective offset,
             ' e.g. 36 + 10 - 8 = 38 with offset 15.
             CurrentHeight += Block + Distance - CInt(PerspectiveHeight / 2)
@@ -346,20 +351,24 @@ Public Class GBlockChart
                     If _DrawDataLines Then
                         ' The line runs 30 pixels right, leaving a 5 pixel gap before the box or
                         ' text at +35.
-                        g.DrawLine(New Pen(_DataLineColor, 1), NamesPoints(i), New Point(NamesPoints(i).X + 30, NamesPoints(i).Y))
+                        Using pen As New Pen(_DataLineColor, 1)
+                            g.DrawLine(pen, NamesPoints(i), New Point(NamesPoints(i).X + 30, NamesPoints(i).Y))
+                        End Using
                     End If
-                    If _DrawDataNamesBoxes Then
-                        ' The box is centred vertically on the anchor point.
-                        g.FillRectangle(New SolidBrush(Data(i).FillColor), New Rectangle(NamesPoints(i).X + 35, NamesPoints(i).Y - CInt(_DataNamesBoxLength / 2), _DataNamesBoxLength, _DataNamesBoxLength))
-                        g.DrawRectangle(New Pen(_DataNamesBoxBorderColor), New Rectangle(NamesPoints(i).X + 35, NamesPoints(i).Y - CInt(_DataNamesBoxLength / 2), _DataNamesBoxLength, _DataNamesBoxLength))
-                        ' The shadow is drawn first, one pixel right and down from the text, so
-                        ' the text paints over it.
-                        If _DrawDataNamesShadow Then g.DrawString(Data(i).Name, Font, New SolidBrush(_DateNamesShadowColor), New Point(NamesPoints(i).X + 35 + _DataNamesBoxLength + 6, NamesPoints(i).Y - CInt(nameSize.Height / 2) + 2))
-                        g.DrawString(Data(i).Name, Font, New SolidBrush(ForeColor), New Point(NamesPoints(i).X + 35 + _DataNamesBoxLength + 5, NamesPoints(i).Y - CInt(nameSize.Height / 2) + 1))
-                    Else
-                        If _DrawDataNamesShadow Then g.DrawString(Data(i).Name, Font, New SolidBrush(_DateNamesShadowColor), New Point(NamesPoints(i).X + 35, NamesPoints(i).Y - CInt(nameSize.Height / 2) + 2))
-                        g.DrawString(Data(i).Name, Font, New SolidBrush(ForeColor), New Point(NamesPoints(i).X + 35, NamesPoints(i).Y - CInt(nameSize.Height / 2) + 1))
-                    End If
+                    Using boxBrush As New SolidBrush(Data(i).FillColor), boxPen As New Pen(_DataNamesBoxBorderColor), shadowBrush As New SolidBrush(_DateNamesShadowColor), textBrush As New SolidBrush(ForeColor)
+                        If _DrawDataNamesBoxes Then
+                            ' The box is centred vertically on the anchor point.
+                            g.FillRectangle(boxBrush, New Rectangle(NamesPoints(i).X + 35, NamesPoints(i).Y - CInt(_DataNamesBoxLength / 2), _DataNamesBoxLength, _DataNamesBoxLength))
+                            g.DrawRectangle(boxPen, New Rectangle(NamesPoints(i).X + 35, NamesPoints(i).Y - CInt(_DataNamesBoxLength / 2), _DataNamesBoxLength, _DataNamesBoxLength))
+                            ' The shadow is drawn first, one pixel right and down from the text, so
+                            ' the text paints over it.
+                            If _DrawDataNamesShadow Then g.DrawString(Data(i).Name, Font, shadowBrush, New Point(NamesPoints(i).X + 35 + _DataNamesBoxLength + 6, NamesPoints(i).Y - CInt(nameSize.Height / 2) + 2))
+                            g.DrawString(Data(i).Name, Font, textBrush, New Point(NamesPoints(i).X + 35 + _DataNamesBoxLength + 5, NamesPoints(i).Y - CInt(nameSize.Height / 2) + 1))
+                        Else
+                            If _DrawDataNamesShadow Then g.DrawString(Data(i).Name, Font, shadowBrush, New Point(NamesPoints(i).X + 35, NamesPoints(i).Y - CInt(nameSize.Height / 2) + 2))
+                            g.DrawString(Data(i).Name, Font, textBrush, New Point(NamesPoints(i).X + 35, NamesPoints(i).Y - CInt(nameSize.Height / 2) + 1))
+                        End If
+                    End Using
                 Next
             End If
         End If
@@ -383,9 +392,8 @@ Public Class GBlockChart
     End Sub
 
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
-        ' The base OnPaint is not called, so handlers of this control's Paint event are not
-        ' raised.
         DrawBlockChart(e.Graphics)
+        MyBase.OnPaint(e)
     End Sub
 
 #End Region

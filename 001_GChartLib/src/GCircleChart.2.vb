@@ -20,8 +20,13 @@ Partial Public Class GCircleChart
 		' name still starts inside the control.
 		Dim nameWidth As Integer = g.MeasureString(data.Name, Font).ToSize.Width + 5
 
-		Return New Point() {New Point(dataCircleRect.Left + CInt(dataCircleRect.Width / 2), y),
-							New Point(Math.Max(outlineX, nameWidth), y)}
+		' The line's gradient needs two different points, e.g. for a circle at the Minimum, which
+		' has no size and touches the outline, so point 1 then moves one pixel left.
+		Dim middle As Integer = dataCircleRect.Left + CInt(dataCircleRect.Width / 2)
+		Dim lineStart As Integer = Math.Max(outlineX, nameWidth)
+		If lineStart = middle Then lineStart -= 1
+
+		Return New Point() {New Point(middle, y), New Point(lineStart, y)}
 	End Function
 
 End Class

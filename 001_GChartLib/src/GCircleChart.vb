@@ -217,9 +217,13 @@ Partial Public Class GCircleChart
 			.SmoothingMode = SmoothingMode.HighQuality
 			' The main circle is inset by one pixel on each side so that the border pen stays
 			' inside the client area.
-			.FillEllipse(New SolidBrush(_CircleColor), New Rectangle(1, 1, Width - 2, Height - 2))
+			Using brush As New SolidBrush(_CircleColor)
+				.FillEllipse(brush, New Rectangle(1, 1, Width - 2, Height - 2))
+			End Using
 			If _DrawCircleBorder Then
-				.DrawEllipse(New Pen(_CircleBorderColor), New Rectangle(1, 1, Width - 2, Height - 2))
+				Using pen As New Pen(_CircleBorderColor)
+					.DrawEllipse(pen, New Rectangle(1, 1, Width - 2, Height - 2))
+				End Using
 			End If
 
 			'Daten in Punkte kalkulieren
@@ -232,8 +236,9 @@ Partial Public Class GCircleChart
 				' The diameter scales Value linearly between Minimum and Maximum across Height
 				' minus two pixels, and integer division truncates. Example: Height 250,
 				' Minimum 0, Maximum 100 and Value 40 give 248 * 40 \ 100 = 99. Only the
-				' height is used, so a non-square control still sizes circles by its height.
-				s = (CInt(Me.Height - 2) * (cdata.Value - Me._Minimum) \ (Me._Maximum - Me._Minimum))
+				' height is used, so a non-square control still sizes circles by its height. When
+				' Minimum equals Maximum every circle stays at 0.
+				If Me._Maximum <> Me._Minimum Then s = (CInt(Me.Height - 2) * (cdata.Value - Me._Minimum) \ (Me._Maximum - Me._Minimum))
 				' Each data object may appear only once in Data, because adding the same key
 				' twice makes Dictionary.Add throw.
 				CalculatedSize.Add(cdata, s)
@@ -272,9 +277,13 @@ Partial Public Class GCircleChart
 						p = New Point(Me.Width - 2 - s, CInt(Me.Height / 2) - CInt(s / 2))
 				End Select
 
-				.FillEllipse(New SolidBrush(item.Key.FillColor), New Rectangle(p, New Size(s, s)))
+				Using brush As New SolidBrush(item.Key.FillColor)
+					.FillEllipse(brush, New Rectangle(p, New Size(s, s)))
+				End Using
 				If item.Key.DrawBorders Then
-					.DrawEllipse(New Pen(item.Key.BorderColor), New Rectangle(p, New Size(s, s)))
+					Using pen As New Pen(item.Key.BorderColor)
+						.DrawEllipse(pen, New Rectangle(p, New Size(s, s)))
+					End Using
 				End If
 				' Positions are stored per data object so that the name pass below can look
 				' them up by the same object.
@@ -294,7 +303,7 @@ Partial Public Class GCircleChart
 						Dim s As Integer = 0
 						' This must stay the same formula as the sizing pass above, or the
 						' rectangle would not match the drawn circle.
-						s = (CInt(Me.Height - 2) * (Me.Data(index).Value - Me._Minimum) \ (Me._Maximum - Me._Minimum))
+						If Me._Maximum <> Me._Minimum Then s = (CInt(Me.Height - 2) * (Me.Data(index).Value - Me._Minimum) \ (Me._Maximum - Me._Minimum))
 
 						'Punkte für die anderen Eigenschaften herrausfinden
 						Dim PointMarker() As Point = Me.FindTopPoint(New Rectangle(FinalPositions(Me.Data(index)), New Size(s, s)), New Rectangle(1, 1, Me.Width - 2, Me.Height - 2), Me.Data(index), e.Graphics)
@@ -304,35 +313,38 @@ Partial Public Class GCircleChart
 						Dim LineRect As New Rectangle(PointMarker(1), New Size(PointMarker(0).X - PointMarker(1).X, 1))
 
 						'Die Linie malen
-						Dim LineBrush As New LinearGradientBrush(PointMarker(0), PointMarker(1), Data(index).LineColor, Data(index).LineColor)
+						Using LineBrush As New LinearGradientBrush(PointMarker(0), PointMarker(1), Data(index).LineColor, Data(index).LineColor), _
+						      ShadowBrush As New SolidBrush(Data(index).ShadowColor), NameBrush As New SolidBrush(Data(index).NameForeColor)
 
-						If Data(index).DrawGradientLine Then
-							LineBrush.LinearColors = New Color() {Data(index).LineColor, Data(index).GradientColor}
-						Else
-							' The shadow is shifted one pixel right and down and drawn before
-							' the line, so the line covers all but its offset edge. Only
-							' non-gradient lines get this shadow.
-							.FillRectangle(New SolidBrush(Data(index).ShadowColor), (New Rectangle(LineRect.X + 1, LineRect.Y + 1, LineRect.Width, LineRect.Height)))
-						End If
-						.FillRectangle(LineBrush, LineRect)
+							If Data(index).DrawGradientLine Then
+								LineBrush.LinearColors = New Color() {Data(index).LineColor, Data(index).GradientColor}
+							ElseIf Data(index).DrawLineShadow Then
+								' The shadow is shifted one pixel right and down and drawn before
+								' the line, so the line covers all but its offset edge. Only
+								' non-gradient lines with DrawLineShadow get this shadow.
+								.FillRectangle(ShadowBrush, (New Rectangle(LineRect.X + 1, LineRect.Y + 1, LineRect.Width, LineRect.Height)))
+							End If
+							.FillRectangle(LineBrush, LineRect)
 
-						'Den Namen zeichnen
-						'Abmessungen des Textes speichern
-						Dim sizes As SizeF = .MeasureString(Data(index).Name, Font)
-						Dim f As Size = sizes.ToSize
+							'Den Namen zeichnen
+							'Abmessungen des Textes speichern
+							Dim sizes As SizeF = .MeasureString(Data(index).Name, Font)
+							Dim f As Size = sizes.ToSize
 
-						'Text malen
-						.DrawString(Data(index).Name, Font, New SolidBrush(Data(index).NameForeColor), New Point(PointMarker(1).X - (f.Width + 5), PointMarker(1).Y - CInt(f.Height / 2)))
-						If Data(index).DrawTextShadow Then
-							'Den Schatten des Textes zeichnen
-							.DrawString(Data(index).Name, Font, New SolidBrush(Data(index).ShadowColor), New Point(PointMarker(1).X - (f.Width + 5) + 1, PointMarker(1).Y - CInt(f.Height / 2) + 1))
-						End If
+							If Data(index).DrawTextShadow Then
+								'Den Schatten des Textes zeichnen
+								.DrawString(Data(index).Name, Font, ShadowBrush, New Point(PointMarker(1).X - (f.Width + 5) + 1, PointMarker(1).Y - CInt(f.Height / 2) + 1))
+							End If
+							'Text malen
+							.DrawString(Data(index).Name, Font, NameBrush, New Point(PointMarker(1).X - (f.Width + 5), PointMarker(1).Y - CInt(f.Height / 2)))
+						End Using
 					Next
 				End If
 			End If
 
 
 		End With
+		MyBase.OnPaint(e)
 	End Sub
 
 	Public Enum GraphDataCirclesPosition

@@ -123,7 +123,9 @@ Public Class GCircularChart
         Dim innerLocation As New Point(_ChartGap, _ChartGap)
         Dim innerSize As New Size(_InnerCircleSize, _InnerCircleSize)
         Dim rect As New Rectangle(innerLocation, innerSize)
-        g.FillEllipse(New SolidBrush(_InnerCircleColor), rect)
+        Using brush As New SolidBrush(_InnerCircleColor)
+            g.FillEllipse(brush, rect)
+        End Using
 
         Dim PointsList As New List(Of Point)
         ' With no data only the inner circle is drawn. This also keeps the division below from
@@ -149,7 +151,7 @@ Public Class GCircularChart
                 ' The extra pixel of pen width makes neighbouring anti-aliased rings overlap
                 ' instead of leaving a seam.
                 Using p1 As New Pen(Data.Item(i).FillColor, lineWidth + 1), _
-                      p2 As New Pen(New SolidBrush(_CircleColor), lineWidth + 1)
+                      p2 As New Pen(_CircleColor, lineWidth + 1)
                     g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                     ' GDI+ angles run clockwise from 3 o'clock, so -90 starts at 12 o'clock. The
                     ' rest of the ring is then drawn in CircleColor.
@@ -167,32 +169,36 @@ Public Class GCircularChart
                     ' example, with a gap of 40, a size of 80 and 4 items: anchor X 81, so pointX
                     ' = 81 + 40 + 40 = 161.
                     Dim pointX As Integer = Points(i).X + lineWidth * Data.Count + CInt(_InnerCircleSize / 2)
-                    Dim lineGradient As New Drawing2D.LinearGradientBrush(Points(i), New Point(pointX, Points(i).Y), Data.Item(i).LineColor, Data.Item(i).LineColor)
-                    ' Without a gradient, both brush ends are LineColor, which draws a solid line.
-                    If Data.Item(i).DrawGradientLine = True Then lineGradient.LinearColors = {Data.Item(i).LineColor, Data.Item(i).GradientColor}
-                    ' The shadow lies one pixel right of the line and one pixel below it, because
-                    ' the line itself is drawn at Y - 1.
-                    If Data.Item(i).DrawLineShadow = True Then g.FillRectangle(New SolidBrush(Data.Item(i).ShadowColor), New Rectangle(New Point(Points(i).X + 1, Points(i).Y), New Size(pointX - Points(i).X, 1)))
-                    g.FillRectangle(lineGradient, New Rectangle(New Point(Points(i).X, Points(i).Y - 1), New Size(pointX - Points(i).X, 1)))
+                    Using lineGradient As New Drawing2D.LinearGradientBrush(Points(i), New Point(pointX, Points(i).Y), Data.Item(i).LineColor, Data.Item(i).LineColor), _
+                          shadowBrush As New SolidBrush(Data.Item(i).ShadowColor), boxBrush As New SolidBrush(Data.Item(i).FillColor), _
+                          boxPen As New Pen(Data.Item(i).BoxBorderColor), nameBrush As New SolidBrush(Data.Item(i).NameForeColor)
+                        ' Without a gradient, both brush ends are LineColor, which draws a solid line.
+                        If Data.Item(i).DrawGradientLine = True Then lineGradient.LinearColors = {Data.Item(i).LineColor, Data.Item(i).GradientColor}
+                        ' The shadow lies one pixel right of the line and one pixel below it, because
+                        ' the line itself is drawn at Y - 1.
+                        If Data.Item(i).DrawLineShadow = True Then g.FillRectangle(shadowBrush, New Rectangle(New Point(Points(i).X + 1, Points(i).Y), New Size(pointX - Points(i).X, 1)))
+                        g.FillRectangle(lineGradient, New Rectangle(New Point(Points(i).X, Points(i).Y - 1), New Size(pointX - Points(i).X, 1)))
 
-                    If Data.Item(i).DrawColorBox = True Then
-                        ' The color box is centred vertically on the label line, 5 pixels past its
-                        ' end.
-                        g.FillRectangle(New SolidBrush(Data.Item(i).FillColor), New Rectangle(pointX + 5, Points(i).Y - CInt(Data.Item(i).BoxSize / 2) - 1, Data.Item(i).BoxSize, Data.Item(i).BoxSize))
-                        g.DrawRectangle(New Pen(Data.Item(i).BoxBorderColor), New Rectangle(pointX + 5, Points(i).Y - CInt(Data.Item(i).BoxSize / 2) - 1, Data.Item(i).BoxSize, Data.Item(i).BoxSize))
-                        ' The text shadow is offset one pixel right and down from the text drawn
-                        ' on the next line.
-                        If Data.Item(i).DrawTextShadow = True Then g.DrawString(Data.Item(i).Name, Font, New SolidBrush(Data.Item(i).ShadowColor), New Point(pointX + 5 + Data.Item(i).BoxSize + 5, Points(i).Y - CInt(size1.Height / 2) + 1))
-                        g.DrawString(Data.Item(i).Name, Font, New SolidBrush(ForeColor), New Point(pointX + 5 + Data.Item(i).BoxSize + 4, Points(i).Y - CInt(size1.Height / 2)))
+                        If Data.Item(i).DrawColorBox = True Then
+                            ' The color box is centred vertically on the label line, 5 pixels past its
+                            ' end.
+                            g.FillRectangle(boxBrush, New Rectangle(pointX + 5, Points(i).Y - CInt(Data.Item(i).BoxSize / 2) - 1, Data.Item(i).BoxSize, Data.Item(i).BoxSize))
+                            g.DrawRectangle(boxPen, New Rectangle(pointX + 5, Points(i).Y - CInt(Data.Item(i).BoxSize / 2) - 1, Data.Item(i).BoxSize, Data.Item(i).BoxSize))
+                            ' The text shadow is offset one pixel right and down from the text drawn
+                            ' on the next line.
+                            If Data.Item(i).DrawTextShadow = True Then g.DrawString(Data.Item(i).Name, Font, shadowBrush, New Point(pointX + 5 + Data.Item(i).BoxSize + 5, Points(i).Y - CInt(size1.Height / 2) + 1))
+                            g.DrawString(Data.Item(i).Name, Font, nameBrush, New Point(pointX + 5 + Data.Item(i).BoxSize + 4, Points(i).Y - CInt(size1.Height / 2)))
 
-                    Else
-                        If Data.Item(i).DrawTextShadow = True Then g.DrawString(Data.Item(i).Name, Font, New SolidBrush(Data.Item(i).ShadowColor), New Point(pointX + 5, Points(i).Y - CInt(size1.Height / 2) + 1))
-                        g.DrawString(Data.Item(i).Name, Font, New SolidBrush(ForeColor), New Point(pointX + 4, Points(i).Y - CInt(size1.Height / 2)))
-                    End If
+                        Else
+                            If Data.Item(i).DrawTextShadow = True Then g.DrawString(Data.Item(i).Name, Font, shadowBrush, New Point(pointX + 5, Points(i).Y - CInt(size1.Height / 2) + 1))
+                            g.DrawString(Data.Item(i).Name, Font, nameBrush, New Point(pointX + 4, Points(i).Y - CInt(size1.Height / 2)))
+                        End If
+                    End Using
                 Next
             End If
         End If
 
+        MyBase.OnPaint(e)
     End Sub
 
 End Class

@@ -321,53 +321,71 @@ Public Class GGraph
         g.Clear(BackColor)
 
         ' Five even steps of the scale.
-        For i As Integer = 1 To 4
-            Dim y As Integer = CInt(i * (Height - 1) / 5)
-            g.DrawLine(New Pen(_HorizontalLineColor), 0, y, Width, y)
-        Next
+        Using pen As New Pen(_HorizontalLineColor)
+            For i As Integer = 1 To 4
+                Dim y As Integer = CInt(i * (Height - 1) / 5)
+                g.DrawLine(pen, 0, y, Width, y)
+            Next
+        End Using
         Dim points As Point() = Enumerable.Range(0, _Values.Length).Select(Function(i) ValuePoint(i)).ToArray
-        For Each p In points
-            g.DrawLine(New Pen(_VerticalLineColor), p.X, 0, p.X, Height)
-        Next
+        Using pen As New Pen(_VerticalLineColor)
+            For Each p In points
+                g.DrawLine(pen, p.X, 0, p.X, Height)
+            Next
+        End Using
 
         If points.Length = 1 Then
-            g.DrawLine(New Pen(_SingleLineGraphColor, 2), 0, points(0).Y, Width, points(0).Y)
+            Using pen As New Pen(_SingleLineGraphColor, 2)
+                g.DrawLine(pen, 0, points(0).Y, Width, points(0).Y)
+            End Using
         ElseIf points.Length > 1 Then
             If _GraphStyle = GraphStyles.Bar Then
-                For i As Integer = 0 To points.Length - 1
-                    ' Each bar fills its share of the width, less a gap on either side.
-                    Dim left As Integer = CInt(i * Width / points.Length)
-                    Dim right As Integer = CInt((i + 1) * Width / points.Length)
-                    Dim bar As New Rectangle(left + 1, points(i).Y, right - left - 3, Height - 1 - points(i).Y)
-                    g.FillRectangle(New SolidBrush(_GraphFillColor), bar)
-                    g.DrawRectangle(New Pen(_GraphLineColor), bar)
-                Next
+                Using brush As New SolidBrush(_GraphFillColor), pen As New Pen(_GraphLineColor)
+                    For i As Integer = 0 To points.Length - 1
+                        ' Each bar fills its share of the width, less a gap on either side.
+                        Dim left As Integer = CInt(i * Width / points.Length)
+                        Dim right As Integer = CInt((i + 1) * Width / points.Length)
+                        Dim bar As New Rectangle(left + 1, points(i).Y, right - left - 3, Height - 1 - points(i).Y)
+                        g.FillRectangle(brush, bar)
+                        g.DrawRectangle(pen, bar)
+                    Next
+                End Using
             Else
                 Dim area As New List(Of Point)(points)
                 area.Add(New Point(points(points.Length - 1).X, Height - 1))
                 area.Add(New Point(points(0).X, Height - 1))
-                g.FillPolygon(New SolidBrush(_GraphFillColor), area.ToArray)
-                g.DrawLines(New Pen(_GraphLineColor, 2), points)
+                Using brush As New SolidBrush(_GraphFillColor), pen As New Pen(_GraphLineColor, 2)
+                    g.FillPolygon(brush, area.ToArray)
+                    g.DrawLines(pen, points)
+                End Using
             End If
         End If
 
         If _HoverIndex >= 0 AndAlso _HoverIndex < points.Length Then
             Dim p As Point = points(_HoverIndex)
-            g.DrawLine(New Pen(_HoverLineColor), p.X, 0, p.X, Height)
-            g.FillEllipse(New SolidBrush(_HoverFillColor), p.X - 3, p.Y - 3, 6, 6)
-            g.DrawEllipse(New Pen(_HoverBorderColor), p.X - 3, p.Y - 3, 6, 6)
+            Using linePen As New Pen(_HoverLineColor), fillBrush As New SolidBrush(_HoverFillColor), borderPen As New Pen(_HoverBorderColor)
+                g.DrawLine(linePen, p.X, 0, p.X, Height)
+                g.FillEllipse(fillBrush, p.X - 3, p.Y - 3, 6, 6)
+                g.DrawEllipse(borderPen, p.X - 3, p.Y - 3, 6, 6)
+            End Using
             ' The label stands above and right of the point, moved back inside the control with
             ' room for its shadow.
             Dim text As String = _Values(_HoverIndex).ToString
             Dim size As Size = g.MeasureString(text, Font).ToSize + New Size(4, 2)
             Dim label As New Rectangle(Math.Max(0, Math.Min(p.X + 6, Width - size.Width - 3)), Math.Max(0, Math.Min(p.Y - size.Height - 6, Height - size.Height - 3)), size.Width, size.Height)
-            g.FillRectangle(New SolidBrush(_HoverLabelShadowColor), New Rectangle(label.X + 2, label.Y + 2, label.Width, label.Height))
-            g.FillRectangle(New SolidBrush(_HoverLabelFillColor), label)
-            g.DrawRectangle(New Pen(_HoverLabelBorderColor), label)
-            g.DrawString(text, Font, New SolidBrush(_HoverLabelForeColor), label.X + 2, label.Y + 1)
+            Using shadowBrush As New SolidBrush(_HoverLabelShadowColor), fillBrush As New SolidBrush(_HoverLabelFillColor),
+                  borderPen As New Pen(_HoverLabelBorderColor), textBrush As New SolidBrush(_HoverLabelForeColor)
+                g.FillRectangle(shadowBrush, New Rectangle(label.X + 2, label.Y + 2, label.Width, label.Height))
+                g.FillRectangle(fillBrush, label)
+                g.DrawRectangle(borderPen, label)
+                g.DrawString(text, Font, textBrush, label.X + 2, label.Y + 1)
+            End Using
         End If
 
-        g.DrawRectangle(New Pen(_BorderColor), 0, 0, Width - 1, Height - 1)
+        Using pen As New Pen(_BorderColor)
+            g.DrawRectangle(pen, 0, 0, Width - 1, Height - 1)
+        End Using
+        MyBase.OnPaint(e)
     End Sub
 
     ''' <summary>

@@ -419,7 +419,9 @@ Public Class GHexaChart
             pList2.Add(tempP)
             If _DrawInnerStructure Then
                 ' With the default line width of 5, the spokes are 3 pixels wide.
-                g.DrawLine(New Pen(_InnerStructureColor, _HexagonLineWidth - 2), mid, points(i))
+                Using pen As New Pen(_InnerStructureColor, _HexagonLineWidth - 2)
+                    g.DrawLine(pen, mid, points(i))
+                End Using
             End If
             ' Outer points sit 15% beyond each corner, outside the hexagon's outline.
             tempP = GetPointOnLine(mid, points(i), 100 + 15)
@@ -432,7 +434,9 @@ Public Class GHexaChart
             _DescriptionRects.Add(New Rectangle(Point.X - 5, Point.Y - 5, 10, 10))
             If _DrawOuterPoints Then
                 ' A 1×1 ellipse stroked with a 2-pixel pen renders as a small dot.
-                g.DrawEllipse(New Pen(_OuterPointsColor, 2), New Rectangle(Point.X - 1, Point.Y - 1, 1, 1))
+                Using pen As New Pen(_OuterPointsColor, 2)
+                    g.DrawEllipse(pen, New Rectangle(Point.X - 1, Point.Y - 1, 1, 1))
+                End Using
             End If
         Next
 
@@ -441,8 +445,10 @@ Public Class GHexaChart
         If _DrawInnerStructure Then
             Dim p2Arr As Point() = pList2.ToArray
             Dim p1Arr As Point() = pList.ToArray
-            g.DrawPolygon(New Pen(_InnerStructureColor, _HexagonLineWidth - 2), p1Arr)
-            g.DrawPolygon(New Pen(_InnerStructureColor, _HexagonLineWidth - 2), p2Arr)
+            Using pen As New Pen(_InnerStructureColor, _HexagonLineWidth - 2)
+                g.DrawPolygon(pen, p1Arr)
+                g.DrawPolygon(pen, p2Arr)
+            End Using
         End If
     End Sub
 
@@ -477,10 +483,14 @@ Public Class GHexaChart
 
         ' Shadows are offset 2 px right and down and drawn before what casts them.
         If _DrawHexagonShadow Then
-            g.DrawPolygon(New Pen(_ShadowColor, _HexagonShadowWidth), points.Select(Function(p) New Point(p.X + 2, p.Y + 2)).ToArray)
+            Using pen As New Pen(_ShadowColor, _HexagonShadowWidth)
+                g.DrawPolygon(pen, points.Select(Function(p) New Point(p.X + 2, p.Y + 2)).ToArray)
+            End Using
         End If
         DrawInnerStructure(g, mid, points)
-        g.DrawPolygon(New Pen(_HexagonColor, _HexagonLineWidth), points)
+        Using pen As New Pen(_HexagonColor, _HexagonLineWidth)
+            g.DrawPolygon(pen, points)
+        End Using
 
         For Each dat As GHexaChartData In _data
             If dat.Values Is Nothing Then Continue For
@@ -490,24 +500,34 @@ Public Class GHexaChart
                 dataPoints(i) = GetPointOnLine(mid, points(i), dat.Values(i))
             Next
             If _DrawDataShadow Then
-                g.DrawPolygon(New Pen(_ShadowColor, _DataLineWidth), dataPoints.Select(Function(p) New Point(p.X + 2, p.Y + 2)).ToArray)
+                Using pen As New Pen(_ShadowColor, _DataLineWidth)
+                    g.DrawPolygon(pen, dataPoints.Select(Function(p) New Point(p.X + 2, p.Y + 2)).ToArray)
+                End Using
             End If
             If _DrawFilledData Then
-                Dim fill As Brush = New SolidBrush(dat.FillColor)
+                Dim fill As Brush
                 If dat.UseGradient Then
                     fill = New LinearGradientBrush(New Rectangle(_HexagonGap, _HexagonGap, 2 * _HexagonSideLength, 2 * halfHeight), dat.FillColor, dat.GradientColor, LinearGradientMode.Vertical)
                 ElseIf dat.UseFillStyle Then
                     fill = New HatchBrush(dat.FillStyle, dat.FillColor, Color.Transparent)
+                Else
+                    fill = New SolidBrush(dat.FillColor)
                 End If
-                g.FillPolygon(fill, dataPoints)
+                Using fill
+                    g.FillPolygon(fill, dataPoints)
+                End Using
             End If
             If _DrawDataBorders Then
-                g.DrawPolygon(New Pen(dat.BorderColor, _DataLineWidth), dataPoints)
+                Using pen As New Pen(dat.BorderColor, _DataLineWidth)
+                    g.DrawPolygon(pen, dataPoints)
+                End Using
             End If
             If _DrawDataPoints Then
-                For Each p As Point In dataPoints
-                    g.FillEllipse(New SolidBrush(dat.PointColor), New Rectangle(p.X - 2, p.Y - 2, 4, 4))
-                Next
+                Using brush As New SolidBrush(dat.PointColor)
+                    For Each p As Point In dataPoints
+                        g.FillEllipse(brush, New Rectangle(p.X - 2, p.Y - 2, 4, 4))
+                    Next
+                End Using
             End If
         Next
 
@@ -519,13 +539,16 @@ Public Class GHexaChart
             For Each dat As GHexaChartData In _data
                 Dim entry As New Rectangle(_HexagonGap, entryTop, 12 + g.MeasureString(dat.Name, Font).ToSize.Width, Font.Height)
                 Dim box As New Rectangle(entry.X, entry.Y + CInt((entry.Height - 8) / 2), 8, 8)
-                g.FillRectangle(New SolidBrush(dat.FillColor), box)
-                g.DrawRectangle(New Pen(dat.BorderColor), box)
-                g.DrawString(dat.Name, Font, New SolidBrush(ForeColor), entry.X + 12, entry.Y)
+                Using boxBrush As New SolidBrush(dat.FillColor), boxPen As New Pen(dat.BorderColor), nameBrush As New SolidBrush(ForeColor)
+                    g.FillRectangle(boxBrush, box)
+                    g.DrawRectangle(boxPen, box)
+                    g.DrawString(dat.Name, Font, nameBrush, entry.X + 12, entry.Y)
+                End Using
                 _DataRects.Add(entry)
                 entryTop += entry.Height
             Next
         End If
+        MyBase.OnPaint(e)
     End Sub
 
 

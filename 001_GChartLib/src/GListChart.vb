@@ -267,52 +267,55 @@ Public Class GListChart
             Dim lowerRight As New Point((Me._ElementsPerRow * (Me._ElementSize + Me._ElementDistance)) + 5, CInt(Me._Maximum / Me._ElementsPerRow) - 5)
             ' Both ends start as FillColor, giving a plain fill unless the gradient is turned on
             ' below.
-            Dim FillColorBrush As New LinearGradientBrush(UpperLeft, lowerRight, Me._FillColor, Me._FillColor)
-            If Me._DrawGradientFillColor Then
-                FillColorBrush.LinearColors = {Me._FillColor, Me._GradientColor}
-            End If
+            Using FillColorBrush As New LinearGradientBrush(UpperLeft, lowerRight, Me._FillColor, Me._FillColor), _
+                  ElementBrush As New SolidBrush(Me._ElementColor), ElementBorderPen As New Pen(Me._ElementBorderColor)
+                If Me._DrawGradientFillColor Then
+                    FillColorBrush.LinearColors = {Me._FillColor, Me._GradientColor}
+                End If
 
-            ' Each element is drawn in three layers: the base in ElementColor, then the fill if it
-            ' counts as filled, then the border. The border comes last so the fill never covers
-            ' it.
-            If Me._DrawRectangles Then
-                g.FillRectangle(New SolidBrush(Me._ElementColor), New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
-                Select Case Me._FillDirection
-                    Case GraphFillDirection.TopToBottom
-                        ' Top-down filling: the first Value elements are filled.
-                        If currentIndex < Me._value Then
-                            g.FillRectangle(FillColorBrush, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
-                        End If
-                    Case GraphFillDirection.BottomToTop
-                        ' Bottom-up filling: the last Value elements are filled. For example,
-                        ' Maximum 100 and Value 30 fills indices 70 to 99, the bottom three rows
-                        ' with 10 per row.
-                        If Me._Maximum - currentIndex <= Me._value Then
-                            g.FillRectangle(FillColorBrush, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
-                        End If
-                End Select
+                ' Each element is drawn in three layers: the base in ElementColor, then the fill if it
+                ' counts as filled, then the border. The border comes last so the fill never covers
+                ' it.
+                If Me._DrawRectangles Then
+                    g.FillRectangle(ElementBrush, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
+                    Select Case Me._FillDirection
+                        Case GraphFillDirection.TopToBottom
+                            ' Top-down filling: the first Value elements are filled.
+                            If currentIndex < Me._value Then
+                                g.FillRectangle(FillColorBrush, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
+                            End If
+                        Case GraphFillDirection.BottomToTop
+                            ' Bottom-up filling: the last Value elements are filled. For example,
+                            ' Maximum 100 and Value 30 fills indices 70 to 99, the bottom three rows
+                            ' with 10 per row.
+                            If Me._Maximum - currentIndex <= Me._value Then
+                                g.FillRectangle(FillColorBrush, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
+                            End If
+                    End Select
                 
-                g.DrawRectangle(New Pen(Me._ElementBorderColor), New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
-            Else
-                ' The ellipse branch mirrors the rectangle branch. Any change to the fill rule
-                ' must be made in both.
-                g.FillEllipse(New SolidBrush(Me._ElementColor), New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
-                Select Case Me._FillDirection
-                    Case GraphFillDirection.TopToBottom
-                        If currentIndex < Me._value Then
-                            g.FillEllipse(FillColorBrush, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
-                        End If
-                    Case GraphFillDirection.BottomToTop
-                        If Me._Maximum - currentIndex <= Me._value Then
-                            g.FillEllipse(FillColorBrush, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
-                        End If
-                End Select
+                    g.DrawRectangle(ElementBorderPen, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
+                Else
+                    ' The ellipse branch mirrors the rectangle branch. Any change to the fill rule
+                    ' must be made in both.
+                    g.FillEllipse(ElementBrush, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
+                    Select Case Me._FillDirection
+                        Case GraphFillDirection.TopToBottom
+                            If currentIndex < Me._value Then
+                                g.FillEllipse(FillColorBrush, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
+                            End If
+                        Case GraphFillDirection.BottomToTop
+                            If Me._Maximum - currentIndex <= Me._value Then
+                                g.FillEllipse(FillColorBrush, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
+                            End If
+                    End Select
                 
-                g.DrawEllipse(New Pen(Me._ElementBorderColor), New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
-            End If
+                    g.DrawEllipse(ElementBorderPen, New Rectangle(CurrentRectangleLocation.X, CurrentRectangleLocation.Y, Me._ElementSize, Me._ElementSize))
+                End If
+            End Using
             LastRectangleLocation = CurrentRectangleLocation
             CurrentColumn += 1
         Next
+        MyBase.OnPaint(e)
     End Sub
 #End Region
 End Class

@@ -7,15 +7,15 @@ Public Class Form1
     End Sub
 
     Private Sub btnAdd_Click(sender As System.Object, e As System.EventArgs) Handles btnAdd.Click
-        ' CSng throws on an empty box, because the grey hint is not part of Text.
-        GGraph1.AddValue(CSng(tbNewValue.Text))
+        ' An empty box or one without a number adds nothing; the grey hint is not part of Text.
+        If IsNumeric(tbNewValue.Text) Then GGraph1.AddValue(CSng(tbNewValue.Text))
     End Sub
 
     Private Sub btnSet_Click(sender As System.Object, e As System.EventArgs) Handles btnSet.Click
-        ' CInt rounds to a whole number, so "2.5" becomes 2. If either box fails to convert, the
-        ' Override flags below are not set.
-        GGraph1.OverrideMaxValue = CInt(tbMax.Text)
-        GGraph1.OverrideMinValue = CInt(tbMin.Text)
+        ' Nothing is set unless both boxes hold a number.
+        If Not (IsNumeric(tbMax.Text) AndAlso IsNumeric(tbMin.Text)) Then Return
+        GGraph1.OverrideMaxValue = CSng(tbMax.Text)
+        GGraph1.OverrideMinValue = CSng(tbMin.Text)
         GGraph1.OverrideMax = True
         GGraph1.OverrideMin = True
     End Sub
