@@ -84,6 +84,8 @@ Public Class GHexaChartTests
         Dim chart As New GHexaChart With {.BackColor = Color.White, .DrawStructure = False, .DrawOuterPoints = False}
         chart.Data.Add(New GHexaChartData With {.Name = "Empty", .Description = "No values yet", .FillColor = Color.Red, .BorderColor = Color.Red, .PointColor = Color.Red})
         chart.Data.Add(New GHexaChartData With {.Name = "Full", .Description = "All values", .Values = {100, 100, 100, 100, 100, 100}, .FillColor = Color.Lime})
+        ' The mouse can move over the chart before it first paints.
+        MoveMouse(chart, 60, 53)
         Using form = Shown(chart), bmp = Render(chart)
             Assert.Equal(0, CountColor(bmp, New Rectangle(0, 0, 125, 100), Color.Red))
             AssertColor(Color.Lime, bmp, 60, 53)

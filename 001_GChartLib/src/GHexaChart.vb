@@ -60,7 +60,8 @@ Public Class GHexaChart
     Private _DataLineWidth As Integer = 2
     '----------------------------
     'Other
-    Private _DescriptionRects As New List(Of Rectangle)
+    ' Six empty boxes until the first paint, so that a mouse move before it hits none.
+    Private _DescriptionRects As New List(Of Rectangle)(New Rectangle(5) {})
     ''' <summary>
     ''' One ToolTip serves both outer-point and legend descriptions. _ToolTipIsActive records
     ''' whether it is showing, so it is not shown again on every mouse move.
