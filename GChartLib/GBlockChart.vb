@@ -252,8 +252,7 @@ Public Class GBlockChart
         If red < 0 Then red *= -1
         If green < 0 Then green *= -1
         If blue < 0 Then blue *= -1
-        Dim ResultColor As Color = Color.FromArgb(Math.Min(255, red), Math.Min(255, green), Math.Min(255, blue))
-        Return ResultColor
+        Return Color.FromArgb(Math.Min(255, red), Math.Min(255, green), Math.Min(255, blue))
     End Function
 
     ''' <summary>
@@ -261,10 +260,9 @@ Public Class GBlockChart
     ''' (50,25).
     ''' </summary>
     Private Function GetPointOnLine(p1 As Point, p2 As Point, perc As Integer) As Point
-        Dim swk As Single = CInt(p2.X - p1.X) * (perc / 100) + p1.X
-        Dim shk As Single = CInt(p2.Y - p1.Y) * (perc / 100) + p1.Y
-        Dim res As New Point(CInt(swk), CInt(shk))
-        Return res
+        Dim swk As Single = (p2.X - p1.X) * (perc / 100) + p1.X
+        Dim shk As Single = (p2.Y - p1.Y) * (perc / 100) + p1.Y
+        Return New Point(CInt(swk), CInt(shk))
     End Function
 
     Private Sub DrawBlockChart(g As Graphics)

@@ -238,7 +238,7 @@ Partial Public Class GCircleChart
 				' Minimum 0, Maximum 100 and Value 40 give 248 * 40 \ 100 = 99. Only the
 				' height is used, so a non-square control still sizes circles by its height. When
 				' Minimum equals Maximum every circle stays at 0.
-				If Me._Maximum <> Me._Minimum Then s = (CInt(Me.Height - 2) * (cdata.Value - Me._Minimum) \ (Me._Maximum - Me._Minimum))
+				If Me._Maximum <> Me._Minimum Then s = ((Me.Height - 2) * (cdata.Value - Me._Minimum) \ (Me._Maximum - Me._Minimum))
 				' Each data object may appear only once in Data, because adding the same key
 				' twice makes Dictionary.Add throw.
 				CalculatedSize.Add(cdata, s)
@@ -303,7 +303,7 @@ Partial Public Class GCircleChart
 						Dim s As Integer = 0
 						' This must stay the same formula as the sizing pass above, or the
 						' rectangle would not match the drawn circle.
-						If Me._Maximum <> Me._Minimum Then s = (CInt(Me.Height - 2) * (Me.Data(index).Value - Me._Minimum) \ (Me._Maximum - Me._Minimum))
+						If Me._Maximum <> Me._Minimum Then s = ((Me.Height - 2) * (Me.Data(index).Value - Me._Minimum) \ (Me._Maximum - Me._Minimum))
 
 						'Punkte für die anderen Eigenschaften herrausfinden
 						Dim PointMarker() As Point = Me.FindTopPoint(New Rectangle(FinalPositions(Me.Data(index)), New Size(s, s)), New Rectangle(1, 1, Me.Width - 2, Me.Height - 2), Me.Data(index), e.Graphics)

@@ -403,10 +403,9 @@ Public Class GHexaChart
     ''' hit boxes follow the latest geometry. points must hold at least six corners.
     ''' </summary>
     Private Sub DrawInnerStructure(g As Graphics, mid As Point, points As Point())
-        Dim pList As New List(Of Point) 'First 33% Points
-        Dim pList2 As New List(Of Point) 'Second 66% Points
-        Dim pList3 As New List(Of Point)
-        Dim tempP As Point
+        Dim innerRing As New List(Of Point) 'First 33% Points
+        Dim outerRing As New List(Of Point) 'Second 66% Points
+        Dim outerPoints As New List(Of Point)
 
         ' Cleared first so the list holds exactly six boxes after each call instead of growing
         ' with every paint.
@@ -414,10 +413,8 @@ Public Class GHexaChart
 
         For i As Integer = 0 To 5
             ' Ring points lie at 33% and 66% along each spoke.
-            tempP = GetPointOnLine(mid, points(i), 33)
-            pList.Add(tempP)
-            tempP = GetPointOnLine(mid, points(i), 66)
-            pList2.Add(tempP)
+            innerRing.Add(GetPointOnLine(mid, points(i), 33))
+            outerRing.Add(GetPointOnLine(mid, points(i), 66))
             If _DrawInnerStructure Then
                 ' With the default line width of 5, the spokes are 3 pixels wide.
                 Using pen As New Pen(_InnerStructureColor, _HexagonLineWidth - 2)
@@ -425,11 +422,10 @@ Public Class GHexaChart
                 End Using
             End If
             ' Outer points sit 15% beyond each corner, outside the hexagon's outline.
-            tempP = GetPointOnLine(mid, points(i), 100 + 15)
-            pList3.Add(tempP)
+            outerPoints.Add(GetPointOnLine(mid, points(i), 100 + 15))
         Next
 
-        For Each Point As Point In pList3
+        For Each Point As Point In outerPoints
             ' The hit box reaches 5 pixels to each side of the point and is added even when
             ' the point is not drawn.
             _DescriptionRects.Add(New Rectangle(Point.X - 5, Point.Y - 5, 10, 10))
@@ -444,11 +440,9 @@ Public Class GHexaChart
 
         ' Rings are drawn after all spokes, so they lie on top of them.
         If _DrawInnerStructure Then
-            Dim p2Arr As Point() = pList2.ToArray
-            Dim p1Arr As Point() = pList.ToArray
             Using pen As New Pen(_InnerStructureColor, _HexagonLineWidth - 2)
-                g.DrawPolygon(pen, p1Arr)
-                g.DrawPolygon(pen, p2Arr)
+                g.DrawPolygon(pen, innerRing.ToArray)
+                g.DrawPolygon(pen, outerRing.ToArray)
             End Using
         End If
     End Sub
